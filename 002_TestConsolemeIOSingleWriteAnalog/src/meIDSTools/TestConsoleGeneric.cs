@@ -21,10 +21,17 @@ namespace meIDSTools
       /// </summary>
       public static int TestConsoleMEIDSProlog()
       {
-         // Set up the console to hold as many lines as possible.
-         Console.BufferWidth = 120;
-         // Larger buffer so the long device listing can be scrolled back.
-         Console.BufferHeight = 2000;
+         try
+         {
+            // Set up the console to hold as many lines as possible.
+            Console.BufferWidth = 120;
+            // Larger buffer so the long device listing can be scrolled back.
+            Console.BufferHeight = 2000;
+         }
+         catch (NotSupportedException)
+         {
+            // This console cannot resize its buffer (a Linux terminal); its own size is kept.
+         }
 
          // Sets how the library handles errors by default. It runs before any other library call.
          meIDS.meErrorSetDefaultProc(ME_ERROR_DEFAULT_PROC_MODE);

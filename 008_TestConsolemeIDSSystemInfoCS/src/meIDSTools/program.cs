@@ -19,8 +19,15 @@ namespace meIDSTools
         {
             // Wide, deep buffer so long listings of many boards and sub-units can be scrolled back
             // rather than lost.
-            Console.BufferWidth = 120;
-            Console.BufferHeight = 2000;
+            try
+            {
+                Console.BufferWidth = 120;
+                Console.BufferHeight = 2000;
+            }
+            catch (NotSupportedException)
+            {
+                // This console cannot resize its buffer (a Linux terminal); its own size is kept.
+            }
 
             int errorcode;
             int i, j, plugged;

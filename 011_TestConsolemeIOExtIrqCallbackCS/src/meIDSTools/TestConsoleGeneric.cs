@@ -29,8 +29,15 @@ namespace meIDSTools
         public static Int32 TestConsoleMEIDSProlog()
         {
             // A wide and tall buffer keeps the full device listing scrollable.
-            System.Console.BufferWidth = 120;
-            System.Console.BufferHeight = 2000;
+            try
+            {
+                System.Console.BufferWidth = 120;
+                System.Console.BufferHeight = 2000;
+            }
+            catch (System.NotSupportedException)
+            {
+                // This console cannot resize its buffer (a Linux terminal); its own size is kept.
+            }
 
             // Reset meIDSError processing
             meIDS_CS.meIDS.meErrorSetDefaultProc(ERROR_PROC_CONSOLE);

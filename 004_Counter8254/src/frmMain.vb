@@ -175,7 +175,7 @@ Public Class frmMain
                 ' Each search starts at subIdx, which is set just past the previous hit, so each
                 ' compatible subdevice is added once. Any error return ends the search for this
                 ' device.
-                meError = meIDS.meQuerySubdeviceByType(idxDevice, subIdx, subdeviceType, &H190004, compatibalSubdevIdx)
+                meError = meIDS.meQuerySubdeviceByType(idxDevice, subIdx, subdeviceType, subdeviceSubtype, compatibalSubdevIdx)
                 If meError = ME_OK Then
                     Dim subdeviceText As String
 

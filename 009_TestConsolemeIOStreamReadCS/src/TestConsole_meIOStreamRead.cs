@@ -25,14 +25,14 @@ namespace TestConsole_meIOStreamRead_CS
             for (int d = 0; d < iNumDevices; d++)
             {
                 // Read information on the device itself, if fixed, user removal count, vendor id, device id, subsystem vendor, 
-                // subsystem device and type, also driver version
+                // subsystem device and type, and whether it is plugged in
                 iError = meIDS.meQueryInfoDevice(d, out int iIsFixed, out int iRemovalCount,
                                                     out int iVendorId, out int iDeviceId, out int iSubVendorId,
-                                                    out int iSubDeviceId, out int iDeviceType, out int iDriverVersion);
+                                                    out int iSubDeviceId, out int iDeviceType, out int iPlugged);
 
-                // Only devices of this type are searched. Once the first one with a matching
+                // Only plugged-in devices are searched. Once the first one with a matching
                 // sub-device is found, the loop stops, so any later matching devices are ignored.
-                if (iDeviceType == 1769473)
+                if (iPlugged == 1769473)
                 {
                     // Check for the presence of the AI-Streaming sub-device
                     iError = meIDS.meQuerySubdeviceByType(d, 0, 1572866, 1638402, out iSubdeviceIndex);

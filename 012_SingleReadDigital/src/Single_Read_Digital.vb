@@ -1,4 +1,4 @@
-Imports meIDSLib
+Imports meIDS_CS
 
 Public Class frmMain
 
@@ -349,6 +349,7 @@ Public Class DiSubdevice
         deviceIndex = DeviceIdx
         subdevIndex = SubdevIdx
         numOfChannels = NumChannels
+        SetSingleFlags(NumChannels)
     End Sub
 
     ' The flags define the number of bits to read/write.

@@ -17,7 +17,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.Single_Read_Digital.Form1
+            Me.MainForm = Global.Single_Read_Digital.frmMain
         End Sub
     End Class
 End Namespace

@@ -107,7 +107,7 @@ Partial Class Frm_Main
         '
         'TB_Command
         '
-        Me.TB_Command.Location = New System.Drawing.Point(127, 12)
+        Me.TB_Command.Location = New System.Drawing.Point(36, 16)
         Me.TB_Command.Name = "TB_Command"
         Me.TB_Command.Size = New System.Drawing.Size(42, 20)
         Me.TB_Command.TabIndex = 1
@@ -115,7 +115,7 @@ Partial Class Frm_Main
         'LB_Command
         '
         Me.LB_Command.AutoSize = True
-        Me.LB_Command.Location = New System.Drawing.Point(97, 16)
+        Me.LB_Command.Location = New System.Drawing.Point(6, 19)
         Me.LB_Command.Name = "LB_Command"
         Me.LB_Command.Size = New System.Drawing.Size(24, 13)
         Me.LB_Command.TabIndex = 0

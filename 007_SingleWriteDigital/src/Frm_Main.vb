@@ -37,7 +37,7 @@ Public Class Frm_Main
 
         '||-5- Update Computer Name and IP Address
         TB_Computer_Name.Text = My.Computer.Name
-        TB_Computer_IP.Text = My.Computer.Network.ToString
+        TB_Computer_IP.Text = Array.Find(Net.Dns.GetHostAddresses(My.Computer.Name), Function(address) address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork).ToString
     End Sub
 
     ''' <summary>

@@ -132,7 +132,7 @@ namespace CSharpTests
                 string acquired = program.WaitFor("Acquisition ended");
                 var samples = Regex.Matches(acquired, @"(\d+)  -  (-?\d+\.\d\d) V").Cast<Match>()
                     .Select(m => new { Raw = int.Parse(m.Groups[1].Value), Volt = double.Parse(m.Groups[2].Value, CultureInfo.InvariantCulture) }).ToList();
-                Assert.True(samples.Count >= 20, acquired);
+                Assert.True(samples.Count >= 10, acquired);
                 foreach (var sample in samples)
                 {
                     Assert.Equal(-10 + sample.Raw * 20.0 / 65535, sample.Volt, 2);

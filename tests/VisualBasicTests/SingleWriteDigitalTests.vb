@@ -28,6 +28,8 @@ Public Class SingleWriteDigitalTests
             Dim window As Form = Open(New Single_Write_Digital.Frm_Main())
             Dim log As RichTextBox = Find(Of RichTextBox)(window, "RTB_Main_Log")
             Assert.True(Net.IPAddress.TryParse(Find(Of TextBox)(window, "TB_Computer_IP").Text, Nothing))
+            ' The command box can be seen inside its group.
+            Assert.True(Find(Of GroupBox)(window, "GroupBox1").ClientRectangle.Contains(Find(Of TextBox)(window, "TB_Command").Bounds))
             Assert.Contains("Working Directory: " & Directory.GetCurrentDirectory(), log.Text)
             Assert.Equal({"UUT1=0,4", "UUT2=0,5", "UUT3=1,2"}, File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlteraPC100.ini")))
 

@@ -67,6 +67,26 @@ namespace CSharpTests
         }
 
         [Fact]
+        public void SingleWriteAnalogReportsAValueTheDriverCannotConvert()
+        {
+            using (var program = new Terminal("TestConsole_meIOSingleWriteAnalog.exe"))
+            {
+                program.WaitFor("Press any key to continue");
+                program.Type("x");
+                program.WaitFor("Channel number (0 - 3)");
+                program.Type("1\r");
+                program.WaitFor("Your choice (1 - 2)");
+                program.Type("2\r");
+                program.WaitFor("Output value V ( 0.00  - 10.00 )");
+                // Not a number passes the program's range check but not the driver's conversion.
+                program.Type("NaN\r");
+                Assert.Matches(@"\*\*\*\*    meUtilityPhysicalToDigital - Error: \d+    \*\*\*\*", program.WaitFor("Press any key to terminate"));
+                program.Type("x");
+                Assert.True(program.Ended());
+            }
+        }
+
+        [Fact]
         public void StreamWriteOutputsAndAppendsUntilEscape()
         {
             using (var program = new Terminal("TestConsole_meIOSingleWriteAnalog_CS.exe"))

@@ -98,8 +98,9 @@ Partial Public Class Frm_Main
             isNumber = Integer.TryParse(text, NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture, value)
         End If
         If Not isNumber Then
-            MainLog(Time_Stamp + " Error: """ + CustomCmdStr + """ is not a number, nothing is written")
-            SubLog(Time_Stamp + " Error: """ + CustomCmdStr + """ is not a number, nothing is written")
+            Dim errorLine As String = Time_Stamp + " Error: """ + CustomCmdStr + """ is not a number, nothing is written"
+            MainLog(errorLine)
+            SubLog(errorLine)
             Return
         End If
 

@@ -199,8 +199,8 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 
 			var bEnd = false;
 			// Each pass selects sub-device, channel and range anew; RETURN in any selection prompt
-			// leaves this loop and reaches the final close.
-			while (true)
+			// or at the value prompt leaves this loop and reaches the final close.
+			while (!bEnd)
 			{
 				int iIndexSubdevice = 0;
 
@@ -223,14 +223,14 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 						Console.Write("\nYour choice (1 - {0}) (RETURN to terminate): ", iTotalSubdevicesAO);
 						string strInput = Console.ReadLine();
 						Console.Write("\n\n");
-						if (strInput.Length == 0)
+						if (string.IsNullOrEmpty(strInput))
 						{
 							bEnd = true;
 							break;
 						}
 						// Menu numbers are one-based; out-of-range numbers repeat the prompt, and
 						// the value is made zero-based after the loop.
-						iIndexSubdevice = Convert.ToInt32(strInput);
+						int.TryParse(strInput, out iIndexSubdevice);
 
 					} while ((iIndexSubdevice < 1) || (iIndexSubdevice > iTotalSubdevicesAO));
 
@@ -258,7 +258,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 						Console.Write("Channel number (0 - {0}) (RETURN to terminate): ", arrSAOSubddevice[iIndexSubdevice].m_iNumberOfChannels - 1);
 						string strInput = Console.ReadLine();
 						Console.Write("\n\n");
-						if (strInput.Length == 0)
+						if (string.IsNullOrEmpty(strInput))
 						{
 							bEnd = true;
 							break;
@@ -266,7 +266,8 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 
 						// Channel numbers are entered zero-based, unlike the sub-device and range
 						// menus.
-						iChannelIndex = Convert.ToInt32(strInput);
+						if (!int.TryParse(strInput, out iChannelIndex))
+							iChannelIndex = -1;
 
 					} while ((iChannelIndex < 0) || (iChannelIndex >= arrSAOSubddevice[iIndexSubdevice].m_iNumberOfChannels));
 
@@ -303,13 +304,13 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 						Console.Write("\nYour choice (1 - {0}) (RETURN to terminate): ", arrSAOSubddevice[iIndexSubdevice].m_iNumberOfRanges);
 						string strInput = Console.ReadLine();
 						Console.Write("\n\n");
-						if (strInput.Length == 0)
+						if (string.IsNullOrEmpty(strInput))
 						{
 							bEnd = true;
 							break;
 						}
 
-						iRangeIndex = Convert.ToInt32(strInput);
+						int.TryParse(strInput, out iRangeIndex);
 
 					} while ((iRangeIndex < 1) || (iRangeIndex > arrSAOSubddevice[iIndexSubdevice].m_iNumberOfRanges));
 
@@ -350,20 +351,20 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 					return;
 				}
 
-				// RETURN here only leaves the value loop and goes back to the selection prompts
-				// instead of ending the program.
 				while (true)
 				{
 					Console.Write("Output value V ( {0:F2}  - {1:F2} ) (RETURN to terminate): ", dPhysicalMin, dPhysicalMax);
 					string strInput = Console.ReadLine();
 					Console.Write("\n\n");
-					if (strInput.Length == 0)
+					if (string.IsNullOrEmpty(strInput))
 					{
+						bEnd = true;
 						break;
 					}
 
-					// Convert in double
-					double dSetValue = Convert.ToDouble(strInput);
+					// Convert in double; text that is no number is asked for again
+					if (!double.TryParse(strInput, out double dSetValue))
+						continue;
 
 					// Check if value is inside the current range
 					if ((dSetValue < dPhysicalMin) || (dPhysicalMax < dSetValue))

@@ -57,10 +57,9 @@ namespace CSharpTests
                 // A value outside the range is asked for again.
                 program.Type("12\r");
                 Assert.DoesNotContain("Output 12", program.WaitFor("Output value V"));
+                // RETURN at the value prompt ends the program.
                 program.Type("\r");
-                program.WaitFor("Channel number (0 - 3)");
-                program.Type("\r");
-                program.WaitFor("Program completed successfully");
+                Assert.DoesNotContain("Channel number", program.WaitFor("Program completed successfully"));
                 program.Type("x");
                 Assert.True(program.Ended());
             }
@@ -101,6 +100,11 @@ namespace CSharpTests
                 program.WaitFor("SPACE to add a new buffer");
                 program.Type("\x1b");
                 program.WaitFor("Output ended");
+                // With the one streaming sub-device there is no menu to return to: the program ends.
+                program.Type("x");
+                Assert.DoesNotContain("Output started", program.WaitFor("Program completed successfully"));
+                program.Type("x");
+                Assert.True(program.Ended());
             }
         }
 

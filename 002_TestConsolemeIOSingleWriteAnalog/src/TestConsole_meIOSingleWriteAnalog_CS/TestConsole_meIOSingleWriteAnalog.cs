@@ -38,8 +38,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
       private static void Main(string[] args)
       {
          // A negative result means the prolog already reported an error. Zero means no devices.
-         // The prolog keeps the driver open in every return path except a failed open or library
-         // query, and this early return skips meClose.
+         // The prolog has closed the driver on both, so this early return needs no meClose.
          int iNumberDevices = TestConsoleGeneric.TestConsoleMEIDSProlog();
          if (iNumberDevices <= 0)
             return;
@@ -167,16 +166,16 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 
          Console.Write("\n\n");
 
-         // Each pass lets the user pick a sub-device and run one output session. The loop only
-         // leaves through an empty answer at the prompt or a failed first write.
-         while (true)
+         // Each pass lets the user pick a sub-device and run one output session. The loop
+         // leaves through an empty answer at the prompt, a failed first write, or the end of the
+         // session when there is only one sub-device.
+         do
          {
             bool bTerminate = false;
 
             // Select the Subdevice
             int iSelected = 0;
-            // With a single sub-device there is no prompt, so pressing RETURN cannot end the outer
-            // loop. Only a failed first write leaves it.
+            // With a single sub-device there is no prompt; the loop ends after its session.
             if (iNumberSubdevicesFound > 1)
             {
                do
@@ -191,15 +190,15 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
                   string ssResponse = Console.ReadLine();
                   Console.Write("\n\n");
 
-                  // An empty line ends the program. Text that is not a number makes
-                  // Convert.ToInt32 throw.
-                  if (ssResponse.Length == 0)
+                  // An empty line, or the end of input, ends the program. Text that is not a
+                  // number becomes 0, which is out of range, so the prompt repeats.
+                  if (string.IsNullOrEmpty(ssResponse))
                   {
                      bTerminate = true;
                      break;
                   }
 
-                  iSelected = Convert.ToInt32(ssResponse);
+                  int.TryParse(ssResponse, out iSelected);
                }
                while (iSelected < 1 || iSelected > iNumberSubdevicesFound);
 
@@ -395,11 +394,16 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
                }
 
                iNumberPointsToBeWritten = 20000;
-               // The status of this append is not checked, so a failed write goes unreported.
+               // A failed append is reported and ends the output.
                iStatus = meIDS.meIOStreamWrite(aoSubdeviceStreaming[iSelected].m_iDeviceIndex,
                                                aoSubdeviceStreaming[iSelected].m_iSubdeviceIndex, ME_IO_STREAM_WRITE_NEXT_FLAGS,
                                                ref aiAOStreamingBufir1[0], ref iNumberPointsToBeWritten,
                                                ME_NOT_USED);
+               if (iStatus != ME_ERRNO_SUCCESS)
+               {
+                  Console.Write("****    meIOStreamWrite - Error: {0}    ****\n\n", iStatus);
+                  bTerminate = true;
+               }
 
             } while (bTerminate == false);
 
@@ -429,6 +433,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
             Console.ReadKey(true);
 
          }
+         while (iNumberSubdevicesFound > 1);
 
          meIDS.meClose(ME_CLOSE_NO_FLAGS);
 

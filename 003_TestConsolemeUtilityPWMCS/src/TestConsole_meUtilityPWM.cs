@@ -199,9 +199,9 @@ namespace TestConsole_meUtilityPWM_CS
 
 					stRead = Console.ReadLine();
 					Console.Write("\n\n");
-					// An empty line is the quit signal. Each prompt sets bTerminate and leaves the
-					// main loop through the check after it.
-					if (stRead.Length == 0)
+					// An empty line, or the end of input, is the quit signal. Each prompt sets
+					// bTerminate and leaves the main loop through the check after it.
+					if (string.IsNullOrEmpty(stRead))
 					{
 						bTerminate = true;
 						break;
@@ -232,7 +232,7 @@ namespace TestConsole_meUtilityPWM_CS
 
 					stRead = Console.ReadLine();
 					Console.Write("\n\n");
-					if (stRead.Length == 0)
+					if (string.IsNullOrEmpty(stRead))
 					{
 						bTerminate = true;
 						break;
@@ -265,7 +265,7 @@ namespace TestConsole_meUtilityPWM_CS
 
 					stRead = Console.ReadLine();
 					Console.Write("\n\n");
-					if (stRead.Length == 0)
+					if (string.IsNullOrEmpty(stRead))
 					{
 						bTerminate = true;
 						break;
@@ -286,7 +286,7 @@ namespace TestConsole_meUtilityPWM_CS
 
 					stRead = Console.ReadLine();
 					Console.Write("\n\n");
-					if (stRead.Length == 0)
+					if (string.IsNullOrEmpty(stRead))
 					{
 						bTerminate = true;
 						break;
@@ -311,7 +311,7 @@ namespace TestConsole_meUtilityPWM_CS
 
 					stRead = Console.ReadLine();
 					Console.Write("\n\n");
-					if (stRead.Length == 0)
+					if (string.IsNullOrEmpty(stRead))
 					{
 						bTerminate = true;
 						break;
@@ -368,7 +368,10 @@ namespace TestConsole_meUtilityPWM_CS
 					// Stop takes only the device and the first of the three sub-devices that were
 					// passed to start.
 					iRet = meIDS.meUtilityPWMStop(arrHmeCounterDevices[iDeviceChosen].m_iDeviceIndex, arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[0]);
-					Console.Write("\n\nPWM Stopped!\n\n");
+					if (iRet != 0)
+						Console.Write("\n\n****    meUtilityPWMStop - Error: {0:D}    ****\n\n", iRet);
+					else
+						Console.Write("\n\nPWM Stopped!\n\n");
 				}
 			}
 

@@ -252,9 +252,9 @@ namespace TestConsole_meIOExtIrqCallback_CS
                         sString = System.Console.ReadLine();
                         System.Console.Write("\n\n");
 
-                        // An empty line ends the program. ReadLine returns null at end of input,
-                        // which this length test does not cover.
-                        if (sString.Length == 0)        // <- CR was pressed
+                        // An empty line ends the program, as does the end of input, where
+                        // ReadLine returns null.
+                        if (string.IsNullOrEmpty(sString))        // <- CR was pressed
                         {
                             ///////////////////// The end
                             //
@@ -315,7 +315,7 @@ namespace TestConsole_meIOExtIrqCallback_CS
                         sString = System.Console.ReadLine();
                         System.Console.Write("\n\n");
 
-                        if (sString.Length == 0)        // <- CR was pressed
+                        if (string.IsNullOrEmpty(sString))        // <- CR was pressed
                         {
                             ///////////////////// The end
                             //

@@ -52,6 +52,8 @@ namespace meIDSTools
          // 0x01020304 prints 1.2.3.4.
          Console.Write("Library version: {0}.{1}.{2}.{3}\n", (iVersion >> 24) & 0xFF, (iVersion >> 16) & 0xFF, (iVersion >> 8) & 0xFF, iVersion & 0xFF);
 
+         // Once the driver is open, every early return below closes it again; only a positive
+         // count leaves it open for the caller to close.
          iStatus = meIDS.meOpen(ME_OPEN_NO_FLAGS);
 
          if (iStatus != 0)
@@ -71,6 +73,7 @@ namespace meIDSTools
             Console.Write("Press any key to terminate\n\n");
             Console.ReadKey(true);
 
+            meIDS.meClose(0);
             return -1;
          }
 
@@ -89,6 +92,7 @@ namespace meIDSTools
             Console.Write("Press any key to terminate\n\n");
             Console.ReadKey(true);
 
+            meIDS.meClose(0);
             return -1;
          }
 
@@ -98,6 +102,7 @@ namespace meIDSTools
             Console.Write("Press any key to terminate\n\n");
             Console.ReadKey(true);
 
+            meIDS.meClose(0);
             return 0;
          }
 

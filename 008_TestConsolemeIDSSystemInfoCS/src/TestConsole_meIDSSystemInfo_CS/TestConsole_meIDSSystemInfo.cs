@@ -14,8 +14,8 @@ namespace TestConsole_meIDSSystemInfo_CS
             int check;
 
             check = TestConsoleGeneric.TestConsoleMEIDSProlog();
-            // A non-positive prolog result means start-up failed, so exit without closing the
-            // driver or waiting for a key.
+            // A non-positive prolog result means start-up failed; the prolog has closed the driver
+            // and waited for a key.
             if (check <= 0) return;
 
 

@@ -62,8 +62,8 @@ namespace meIDSTools
              * -------------------------------------------------------------
              */
             errorcode = meIDS.meOpen(0);
-            // The library is opened only after its version is read; there is no matching close on
-            // any return path.
+            // The library is opened only after its version is read; every early return after this
+            // closes it again.
             if (errorcode != 0)
             {
                 Console.Write("****    Open - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
@@ -80,6 +80,7 @@ namespace meIDSTools
             {
                 Console.Write("****    QueryVersionMainmeIDS - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
                 Console.ReadKey(true);
+                meIDS.meClose(0);
                 return -1;
             }
             Console.Write("Main meIDS version: {0}.{1}.{2}.{3}\n", (mainislversion >> 24) & 0xff, (mainislversion >> 16) & 0xff, (mainislversion >> 8) & 0xff, mainislversion & 0xff);
@@ -92,6 +93,7 @@ namespace meIDSTools
             {
                 Console.Write("****    QueryNumberDevices - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
                 Console.ReadKey(true);
+                meIDS.meClose(0);
                 return -1;
             }
             // An empty system is not an error: it returns 0 so callers can tell it apart from the
@@ -100,6 +102,7 @@ namespace meIDSTools
             {
                 Console.Write("****    No ME-IDS devices found in system    ****\n\nPress any key to terminate\n\n");
                 Console.ReadKey(true);
+                meIDS.meClose(0);
                 return 0;
             }
             Console.Write("Number of Devices: {0}\n\n", ndevicesislme);

@@ -64,8 +64,8 @@ namespace meIDSTools
             System.Console.Write(sMsgString, (iIDSDriverVersion >> 24) & 0xff, (iIDSDriverVersion >> 16) & 0xff, (iIDSDriverVersion >> 8) & 0xff, (iIDSDriverVersion) & 0xff);
 
 
-            // After a successful meOpen the caller owns the open driver and must call meClose,
-            // including when 0 is returned.
+            // After a successful meOpen every early return below closes the driver again; only a
+            // positive count leaves it open for the caller to close.
             iRetVal = meIDS_CS.meIDS.meOpen(NO_FLAGS);
 
             if (iRetVal != ERROR_NONE)
@@ -89,6 +89,7 @@ namespace meIDSTools
                 System.Console.Write("Press any key to terminate\n\n");
                 System.Console.ReadKey(true);
 
+                meIDS_CS.meIDS.meClose(NO_FLAGS);
                 return -1;
             }
 
@@ -109,6 +110,7 @@ namespace meIDSTools
                 System.Console.Write("Press any key to terminate\n\n");
                 System.Console.ReadKey(true);
 
+                meIDS_CS.meIDS.meClose(NO_FLAGS);
                 return -1;
             }
 
@@ -118,6 +120,7 @@ namespace meIDSTools
                 System.Console.Write("Press any key to terminate\n\n");
                 System.Console.ReadKey(true);
 
+                meIDS_CS.meIDS.meClose(NO_FLAGS);
                 return 0;
             }
 

@@ -334,7 +334,8 @@ Public Class frmMain
                     Case 0
                         ' Parse runs before AddCoBoxValue, so text that is not an Integer never
                         ' enters the drop-down history. An empty or non-numeric box raises
-                        ' FormatException, which is caught below.
+                        ' FormatException, a number beyond Integer OverflowException; both are
+                        ' caught below.
                         preloadValue = Integer.Parse(coBoxPreloadValue1.Text)
                         AddCoBoxValue(coBoxPreloadValue1, coBoxPreloadValue1.Text)
                         counterMode = Ctr8254Modes(coBoxMode1.SelectedIndex)
@@ -406,6 +407,8 @@ Public Class frmMain
             Catch exc As ArgumentOutOfRangeException
                 MessageBox.Show(exc.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch exc As FormatException
+                MessageBox.Show(exc.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Catch exc As OverflowException
                 MessageBox.Show(exc.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If

@@ -45,7 +45,8 @@ Public Class Counter8254Tests
     Public Sub PreloadOutOfRangeOrNoNumberShowsAnErrorAndWritesNothing()
         Using window As Counter8254.frmMain = Open(New Counter8254.frmMain())
             Dim info As TextBox = Find(Of TextBox)(window, "textBoxInfo")
-            For Each preload As String In {"70000", "x"}
+            ' The last is beyond Integer.
+            For Each preload As String In {"70000", "x", "99999999999"}
                 Find(Of ComboBox)(window, "coBoxPreloadValue1").Text = preload
                 Assert.Equal(1, CloseDialogs(window, Sub() Click(window, "btnPreload1")).Count)
             Next

@@ -308,10 +308,10 @@ Public Class frmMain
                             End If
                         End If
                     End If
-                    ' This reports a failed conversion, or a failed second read or conversion.
-                    If iError <> 0 Then
-                        DisplayErrorMessage("Error: ", iError)
-                    End If
+                End If
+                ' This reports a failed read or conversion, the first or the second.
+                If iError <> 0 Then
+                    DisplayErrorMessage("Error: ", iError)
                 End If
             Finally
                 EnableUI(True)

@@ -218,6 +218,7 @@ Public Class frmMain
                                             ' With three choices A, B and C, the text reads ",
                                             ' Selections: 3 (A, B, C)".
                                             propertyValuePrint.Append(String.Format(", Selections: {0} (", numberOfSelections))
+                                            Dim listStart As Integer = propertyValuePrint.Length
 
                                             For j As Integer = 0 To numberOfSelections - 1
                                                 Dim selectionValue As New StringBuilder(Constants.PROPERTY_STRING_LEN)
@@ -226,10 +227,10 @@ Public Class frmMain
                                                 ' A choice that fails to read is left out of the
                                                 ' list.
                                                 If retValue = 0 Then
-                                                    propertyValuePrint.Append(selectionValue)
-                                                    If j < numberOfSelections - 1 Then
+                                                    If propertyValuePrint.Length > listStart Then
                                                         propertyValuePrint.Append(", ")
                                                     End If
+                                                    propertyValuePrint.Append(selectionValue)
                                                 End If
                                             Next
                                             propertyValuePrint.Append(")")
@@ -276,7 +277,7 @@ Public Class frmMain
         ElseIf propertyAccessType = 0 Then
             Return ", Read only"
         Else
-            Return String.Format("Error access type: 0x{0:X}", propertyAccessType)
+            Return String.Format(", Error access type: 0x{0:X}", propertyAccessType)
         End If
     End Function
 

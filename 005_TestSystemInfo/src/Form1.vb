@@ -18,6 +18,10 @@ Friend Class Form1
 		Dim DeviceName As New VB6.FixedLengthString(1024)
 		
         Err1 = meOpen(0)
+        If Err1 <> 0 Then
+            SystemInfo.Text = "meOpen - Error: " & Str(Err1)
+            Exit Sub
+        End If
         Err1 = meQueryVersionLibrary(LibVersion)
         ' Versions are shown in hex, so 66048 appears as "10200".
         LibraryVersion.Text = Hex(LibVersion)
@@ -28,6 +32,7 @@ Friend Class Form1
         NumberOfDevices.Text = Str(NDevices) & " Devices:"
 		If NDevices = 0 Then
 			SystemInfo.Text = "No devices found"
+			Err1 = meClose(0)
 			Exit Sub
 		End If
 		

@@ -38,7 +38,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
       private static void Main(string[] args)
       {
          // A negative result means the prolog already reported an error. Zero means no devices.
-         // The prolog has closed the driver on both, so this early return needs no meClose.
+         // The prolog leaves the driver open on neither, so this early return needs no meClose.
          int iNumberDevices = TestConsoleGeneric.TestConsoleMEIDSProlog();
          if (iNumberDevices <= 0)
             return;

@@ -69,7 +69,7 @@ namespace meIDSTools
 
          if (iStatus != 0)
          {
-            Console.Write("****    QueryVersionMainmeIDS - Error: {0}    ****\n\n", iStatus);
+            Console.Write("****    QueryVersionMainDriver - Error: {0}    ****\n\n", iStatus);
             Console.Write("Press any key to terminate\n\n");
             Console.ReadKey(true);
 
@@ -167,7 +167,7 @@ namespace meIDSTools
 
             if (iStatus != ME_ERRNO_SUCCESS)
             {
-               Console.Write("****    meQueryNameDevicemeIDS - Error: {0}    ****\n", iStatus);
+               Console.Write("****    meQueryNameDeviceDriver - Error: {0}    ****\n", iStatus);
                Console.Write("Press any key to continue\n\n");
                Console.ReadKey(true);
                continue;
@@ -179,7 +179,7 @@ namespace meIDSTools
 
             if (iStatus != ME_ERRNO_SUCCESS)
             {
-               Console.Write("****    meQueryVersionDevicemeIDS - Error: {0}    ****\n", iStatus);
+               Console.Write("****    meQueryVersionDeviceDriver - Error: {0}    ****\n", iStatus);
                Console.Write("Press any key to continue\n\n");
                Console.ReadKey(true);
                continue;

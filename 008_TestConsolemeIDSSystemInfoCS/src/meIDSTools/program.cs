@@ -78,7 +78,7 @@ namespace meIDSTools
             errorcode = meIDS.meQueryVersionMainDriver(out mainislversion);
             if (errorcode != 0)
             {
-                Console.Write("****    QueryVersionMainmeIDS - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
+                Console.Write("****    QueryVersionMainDriver - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
                 Console.ReadKey(true);
                 meIDS.meClose(0);
                 return -1;
@@ -171,7 +171,7 @@ namespace meIDSTools
                 errorcode = meIDS.meQueryNameDeviceDriver(i, strname, strname.Capacity);
                 if (errorcode != 0)
                 {
-                    Console.Write("****    meQueryNameDevicemeIDS - Error: {0}    ****\n", errorcode);
+                    Console.Write("****    meQueryNameDeviceDriver - Error: {0}    ****\n", errorcode);
                     Console.Write("Press any key to continue\n\n");
                     Console.ReadKey(true);
                     continue;
@@ -181,7 +181,7 @@ namespace meIDSTools
                 errorcode = meIDS.meQueryVersionDeviceDriver(i, out driverversion);
                 if (errorcode != 0)
                 {
-                    Console.Write("****    meQueryVersionDevicemeIDS - Error: {0}    ****\n", errorcode);
+                    Console.Write("****    meQueryVersionDeviceDriver - Error: {0}    ****\n", errorcode);
                     Console.Write("Press any key to continue\n\n");
                     Console.ReadKey(true);
                     continue;

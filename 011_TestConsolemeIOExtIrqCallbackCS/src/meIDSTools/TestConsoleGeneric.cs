@@ -85,7 +85,7 @@ namespace meIDSTools
 
             if (iRetVal != ERROR_NONE)
             {
-                System.Console.Write("****    QueryVersionMainmeIDS - Error: {0}    ****\n\n", iRetVal);
+                System.Console.Write("****    QueryVersionMainDriver - Error: {0}    ****\n\n", iRetVal);
                 System.Console.Write("Press any key to terminate\n\n");
                 System.Console.ReadKey(true);
 
@@ -187,7 +187,7 @@ namespace meIDSTools
 
                 if (iRetVal != ERROR_NONE)
                 {
-                    System.Console.Write("****    meQueryNameDevicemeIDS - Error: {0}    ****\n", iRetVal);
+                    System.Console.Write("****    meQueryNameDeviceDriver - Error: {0}    ****\n", iRetVal);
                     System.Console.Write("Press any key to continue\n\n");
                     System.Console.ReadKey(true);
 
@@ -200,7 +200,7 @@ namespace meIDSTools
 
                 if (iRetVal != ERROR_NONE)
                 {
-                    System.Console.Write("****    meQueryVersionDevicemeIDS - Error: {0}    ****\n", iRetVal);
+                    System.Console.Write("****    meQueryVersionDeviceDriver - Error: {0}    ****\n", iRetVal);
                     System.Console.Write("Press any key to continue\n\n");
                     System.Console.ReadKey(true);
 

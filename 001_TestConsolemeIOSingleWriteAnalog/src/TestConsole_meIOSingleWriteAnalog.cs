@@ -10,14 +10,14 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 	{
 		private const int MAX_RANGES = 16;
 
-		private const int ME_BITSPERSAMPLE_WRITE = 1769473;
+		private const int ME_PLUGGED_IN = 1769473;
 		private const int ME_SUBDEVICE_AO = 1572865;
-		private const int ME_SUBDEVICE_AO_INTERNAL = 1638404;
+		private const int ME_SUBTYPE_SINGLE = 1638404;
 		private const int ME_UNIT_VOLT = 1507329;
 		private const int ME_UNIT_ANY = 1507331;
-		private const int ME_SINGLE_CONFIG_ANALOG_GROUND_GROUND = 393217;
-		private const int ME_SINGLE_CONFIG_AO_REF_INTERN = 458753;
-		private const int ME_SINGLE_CONFIG_AO_EXTERNAL_TRG_OFF = 524289;
+		private const int ME_REF_AO_GROUND = 393217;
+		private const int ME_TRIG_CHAN_DEFAULT = 458753;
+		private const int ME_TRIG_TYPE_SW = 524289;
 		private const int ME_DIR_OUTPUT = 983042;
 		private const int ME_IO_SINGLE_TYPE_NO_FLAGS = 0;
 		private const int ME_IO_SINGLE_NO_FLAGS = 0;
@@ -60,11 +60,11 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 				// Query the System
 				for (int i = 0; i < iNumberOfDevices; i++)
 				{
-					iResult = meIDS.meQueryInfoDevice(i, out int iVendorID, out int iProductID, out int iSerialNumber, out int iRevisionNumber,
-						out int iFIrmwareVersion, out int iNumberStartBits, out int iFunctionality, out int iBitsPerSample);
-					// Only devices reporting this bits-per-sample value are searched for AO
-					// sub-devices; all others are skipped in both passes.
-					if (iBitsPerSample == ME_BITSPERSAMPLE_WRITE)
+					iResult = meIDS.meQueryInfoDevice(i, out int iVendorID, out int iProductID, out int iSerialNumber, out int iBusType,
+						out int iBusNumber, out int iDeviceNumber, out int iFunctionNumber, out int iPlugged);
+					// Only plugged-in devices are searched for AO sub-devices; all others are
+					// skipped in both passes.
+					if (iPlugged == ME_PLUGGED_IN)
 					{
 						int iIndexSubdevice = 0;
 						iResult = meIDS.meQueryNumberSubdevices(i, out int iNumberOfSubdevices);
@@ -73,7 +73,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 							// The search starts at iIndexSubdevice and writes the found index back
 							// into it, so the loop increment then moves past the match; without
 							// that the same sub-device would be found and counted again.
-							iResult = meIDS.meQuerySubdeviceByType(i, iIndexSubdevice, ME_SUBDEVICE_AO, ME_SUBDEVICE_AO_INTERNAL, out iIndexSubdevice);
+							iResult = meIDS.meQuerySubdeviceByType(i, iIndexSubdevice, ME_SUBDEVICE_AO, ME_SUBTYPE_SINGLE, out iIndexSubdevice);
 							if (iResult != meIDS.ME_ERRNO_SUCCESS)
 								// Exit loop on error
 								break;
@@ -107,9 +107,9 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 				iTotalSubdevicesAO = 0;
 				for (int i = 0; i < iNumberOfDevices; i++)
 				{
-					iResult = meIDS.meQueryInfoDevice(i, out int iVendorID, out int iProductID, out int iSerialNumber, out int iRevisionNumber,
-						out int iFIrmwareVersion, out int iNumberStartBits, out int iFunctionality, out int iBitsPerSample);
-					if (iBitsPerSample == ME_BITSPERSAMPLE_WRITE)
+					iResult = meIDS.meQueryInfoDevice(i, out int iVendorID, out int iProductID, out int iSerialNumber, out int iBusType,
+						out int iBusNumber, out int iDeviceNumber, out int iFunctionNumber, out int iPlugged);
+					if (iPlugged == ME_PLUGGED_IN)
 					{
 						int iIndexSubdevice = 0;
 						iResult = meIDS.meQueryNumberSubdevices(i, out int iNumberOfSubdevices);
@@ -117,7 +117,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 						{
 							// Must stay identical to the counting pass, otherwise the index into
 							// arrSAOSubddevice can run past the array sized from the first count.
-							iResult = meIDS.meQuerySubdeviceByType(i, iIndexSubdevice, ME_SUBDEVICE_AO, ME_SUBDEVICE_AO_INTERNAL, out iIndexSubdevice);
+							iResult = meIDS.meQuerySubdeviceByType(i, iIndexSubdevice, ME_SUBDEVICE_AO, ME_SUBTYPE_SINGLE, out iIndexSubdevice);
 							if (iResult != meIDS.ME_ERRNO_SUCCESS)
 								// Exit loop on error
 								break;
@@ -329,7 +329,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 
 				// Configure the single AO register by register
 				iResult = meIDS.meIOSingleConfig(arrSAOSubddevice[iIndexSubdevice].m_iDeviceIndex, arrSAOSubddevice[iIndexSubdevice].m_iSubdeviceIndex, iChannelIndex,
-					iRangeIndex, ME_SINGLE_CONFIG_ANALOG_GROUND_GROUND, ME_SINGLE_CONFIG_AO_REF_INTERN, ME_SINGLE_CONFIG_AO_EXTERNAL_TRG_OFF, 0, 0);
+					iRangeIndex, ME_REF_AO_GROUND, ME_TRIG_CHAN_DEFAULT, ME_TRIG_TYPE_SW, 0, 0);
 				if (iResult != meIDS.ME_ERRNO_SUCCESS)
 				{
 					Console.Write("****    meIOSingleConfig - Error: {0}    ****\n\n", iResult);

@@ -52,22 +52,23 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
          for (int iDevice = 0; iDevice < iNumberDevices; iDevice++)
          {
 
-            int iPlugged;
-            int iLocation;
             int iVendorID;
             int iProductID;
             int iSerialNumber;
-            int iInterface;
+            int iBusType;
+            int iBusNumber;
+            int iDeviceNumber;
+            int iFunctionNumber;
             int iNumberSubdevices;
-            int iDeviceReturnType;
+            int iPlugged;
 
-            iStatus = meIDS.meQueryInfoDevice(iDevice, out iPlugged, out iLocation, out iVendorID, out iProductID,
-                                              out iSerialNumber, out iInterface,
-                                              out iNumberSubdevices, out iDeviceReturnType);
+            iStatus = meIDS.meQueryInfoDevice(iDevice, out iVendorID, out iProductID, out iSerialNumber, out iBusType,
+                                              out iBusNumber, out iDeviceNumber,
+                                              out iFunctionNumber, out iPlugged);
 
-            // Unplugged devices are skipped. iDeviceReturnType is read without checking iStatus,
+            // Unplugged devices are skipped. iPlugged is read without checking iStatus,
             // so a failed query leaves whatever value the out parameter received.
-            if (iDeviceReturnType == ME_PLUGGED_IN)
+            if (iPlugged == ME_PLUGGED_IN)
             {
                int iSubdevice = 0;
                // Scan the device
@@ -114,20 +115,21 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
          for (int iDevice = 0; iDevice < iNumberDevices; iDevice++)
          {
 
-            int iPlugged;
-            int iLocation;
             int iVendorID;
             int iProductID;
             int iSerialNumber;
-            int iInterface;
+            int iBusType;
+            int iBusNumber;
+            int iDeviceNumber;
+            int iFunctionNumber;
             int iNumberSubdevices;
-            int iDeviceReturnType;
+            int iPlugged;
 
-            iStatus = meIDS.meQueryInfoDevice(iDevice, out iPlugged, out iLocation, out iVendorID, out iProductID,
-                                              out iSerialNumber, out iInterface,
-                                              out iNumberSubdevices, out iDeviceReturnType);
+            iStatus = meIDS.meQueryInfoDevice(iDevice, out iVendorID, out iProductID, out iSerialNumber, out iBusType,
+                                              out iBusNumber, out iDeviceNumber,
+                                              out iFunctionNumber, out iPlugged);
 
-            if (iDeviceReturnType == ME_PLUGGED_IN)
+            if (iPlugged == ME_PLUGGED_IN)
             {
                int iSubdevice = 0;
                // Scan the device

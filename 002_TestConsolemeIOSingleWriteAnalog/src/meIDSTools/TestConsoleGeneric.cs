@@ -114,18 +114,19 @@ namespace meIDSTools
 
          for (int iDevice = 0; iDevice < iNumberDevices; iDevice++)
          {
-            int iPlugged;
-            int iLocation;
             int iVendorID;
             int iProductID;
             int iSerialNumber;
-            int iInterface;
+            int iBusType;
+            int iBusNumber;
+            int iDeviceNumber;
+            int iFunctionNumber;
             int iNumberSubdevices;
-            int iDeviceReturnType;
+            int iPlugged;
 
-            iStatus = meIDS.meQueryInfoDevice(iDevice, out iPlugged, out iLocation, out iVendorID,
-                                              out iProductID, out iSerialNumber, out iInterface,
-                                              out iNumberSubdevices, out iDeviceReturnType);
+            iStatus = meIDS.meQueryInfoDevice(iDevice, out iVendorID, out iProductID, out iSerialNumber,
+                                              out iBusType, out iBusNumber, out iDeviceNumber,
+                                              out iFunctionNumber, out iPlugged);
 
             // A failed query skips only this device. The others are still listed.
             if (iStatus != ME_ERRNO_SUCCESS)
@@ -136,8 +137,8 @@ namespace meIDSTools
                continue;
             }
 
-            string ssPlugged = iDeviceReturnType == ME_PLUGGED_IN ? "" : "! ";
-            Console.Write("{0}Device: {1} - {2}\n----------\n\n", ssPlugged, iDevice, iDeviceReturnType == ME_PLUGGED_IN ? "Plugged in" : "NOT plugged in");
+            string ssPlugged = iPlugged == ME_PLUGGED_IN ? "" : "! ";
+            Console.Write("{0}Device: {1} - {2}\n----------\n\n", ssPlugged, iDevice, iPlugged == ME_PLUGGED_IN ? "Plugged in" : "NOT plugged in");
 
             iStatus = meIDS.meQueryNameDevice(iDevice, sbDeviceNameBuffer, sbDeviceNameBuffer.Capacity);
 

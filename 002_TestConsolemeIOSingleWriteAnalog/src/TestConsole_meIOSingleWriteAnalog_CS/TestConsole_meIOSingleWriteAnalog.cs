@@ -300,7 +300,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
 
             // Populate the buffer to be written to the output FIFO.
             // We will use a sawtooth over 0 - Max value.
-            int[] aiAOStreamingBufir1 = new int[20000];
+            int[] aiAOStreamingBuffer = new int[20000];
             // Passed by ref, so the driver can overwrite it with the count actually written. It is
             // reset before every write.
             int iNumberPointsToBeWritten = 20000;
@@ -309,13 +309,13 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
             // 10000*65535/20000 = 32767. The last sample stays just under iMaxData. The product
             // iPoints*iMaxData must fit in an int, and at most about 20000*iMaxData is reached.
             for (int iPoints = 0; iPoints < 20000; iPoints++)
-               aiAOStreamingBufir1[iPoints] = (iPoints * iMaxData) / 20000;
+               aiAOStreamingBuffer[iPoints] = (iPoints * iMaxData) / 20000;
 
             // The first write uses the FIRST flags and fills the buffer before the start. Later
             // writes use the NEXT flags.
             iStatus = meIDS.meIOStreamWrite(aoSubdeviceStreaming[iSelected].m_iDeviceIndex,
                                             aoSubdeviceStreaming[iSelected].m_iSubdeviceIndex, ME_IO_STREAM_WRITE_FIRST_FLAGS,
-                                            ref aiAOStreamingBufir1[0], ref iNumberPointsToBeWritten,
+                                            ref aiAOStreamingBuffer[0], ref iNumberPointsToBeWritten,
                                             ME_NOT_USED);
 
             if (iStatus != ME_ERRNO_SUCCESS)
@@ -344,7 +344,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
             meIOStreamStartList[0].iErrno = 0;
 
             iStatus = meIDS.meIOStreamStart(ref meIOStreamStartList[0], 1, ME_NOT_USED);
-            if (iStatus != 0)
+            if (iStatus != ME_ERRNO_SUCCESS)
             {
                Console.Write("****    meIOStreamStart - Error: {0}    ****\n\n", iStatus);
                Console.Write("Press any key to terminate\n\n");
@@ -383,7 +383,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
                if (bAscending)
                {
                   for (int iPoints = 0; iPoints < 20000; iPoints++)
-                     aiAOStreamingBufir1[iPoints] = (iPoints * iMaxData) / 20000;
+                     aiAOStreamingBuffer[iPoints] = (iPoints * iMaxData) / 20000;
                   bAscending = false;
                }
                else
@@ -391,7 +391,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
                   // Falling ramp. Sample 0 gives exactly iMaxData and the last sample gives
                   // iMaxData/20000.
                   for (int iPoints = 0; iPoints < 20000; iPoints++)
-                     aiAOStreamingBufir1[iPoints] = ((20000 - iPoints) * iMaxData) / 20000;
+                     aiAOStreamingBuffer[iPoints] = ((20000 - iPoints) * iMaxData) / 20000;
                   bAscending = true;
                }
 
@@ -399,7 +399,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
                // A failed append is reported and ends the output.
                iStatus = meIDS.meIOStreamWrite(aoSubdeviceStreaming[iSelected].m_iDeviceIndex,
                                                aoSubdeviceStreaming[iSelected].m_iSubdeviceIndex, ME_IO_STREAM_WRITE_NEXT_FLAGS,
-                                               ref aiAOStreamingBufir1[0], ref iNumberPointsToBeWritten,
+                                               ref aiAOStreamingBuffer[0], ref iNumberPointsToBeWritten,
                                                ME_NOT_USED);
                if (iStatus != ME_ERRNO_SUCCESS)
                {
@@ -420,7 +420,7 @@ namespace TestConsole_meIOSingleWriteAnalog_CS
             meIOStreamStopList[0].iErrno = 0;
 
             iStatus = meIDS.meIOStreamStop(ref meIOStreamStopList[0], 1, ME_NOT_USED);
-            if (iStatus != 0)
+            if (iStatus != ME_ERRNO_SUCCESS)
             {
                Console.Write("****    meIOStreamStop - Error: {0}    ****\n\n", iStatus);
                Console.Write("Press any key to terminate\n\n");

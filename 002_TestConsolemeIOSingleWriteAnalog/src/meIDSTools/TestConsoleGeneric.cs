@@ -39,7 +39,7 @@ namespace meIDSTools
          int iVersion;
          int iStatus = meIDS.meQueryVersionLibrary(out iVersion);
 
-         if (iStatus != 0)
+         if (iStatus != ME_ERRNO_SUCCESS)
          {
             Console.Write("****    QueryVersionLibrary - Error: {0}    ****\n\n", iStatus);
             Console.Write("Press any key to terminate\n\n");
@@ -56,7 +56,7 @@ namespace meIDSTools
          // count leaves it open for the caller to close.
          iStatus = meIDS.meOpen(ME_OPEN_NO_FLAGS);
 
-         if (iStatus != 0)
+         if (iStatus != ME_ERRNO_SUCCESS)
          {
             Console.Write("****    Open - Error: {0}    ****\n\n", iStatus);
             Console.Write("Press any key to terminate\n\n");
@@ -67,7 +67,7 @@ namespace meIDSTools
 
          iStatus = meIDS.meQueryVersionMainDriver(out iVersion);
 
-         if (iStatus != 0)
+         if (iStatus != ME_ERRNO_SUCCESS)
          {
             Console.Write("****    QueryVersionMainDriver - Error: {0}    ****\n\n", iStatus);
             Console.Write("Press any key to terminate\n\n");
@@ -85,7 +85,7 @@ namespace meIDSTools
          int iNumberDevices;
          iStatus = meIDS.meQueryNumberDevices(out iNumberDevices);
 
-         if (iStatus != 0)
+         if (iStatus != ME_ERRNO_SUCCESS)
          {
             Console.Write("****    QueryNumberDevices - Error: {0}    ****\n\n",
                           iStatus);

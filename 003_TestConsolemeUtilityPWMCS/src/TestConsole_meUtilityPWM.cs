@@ -38,18 +38,18 @@ namespace TestConsole_meUtilityPWM_CS
 			//! Find number of counter devices in system and count the counter subdevices on each of such devices
 			for (int iIndex = 0; iIndex < iNumberOfDevices; iIndex++)
 			{
-				int iSubdeviceTypeOut;			// Getting a system device type by calling meQueryInfoDevice
-				IntPtr DeviceNameOut = new IntPtr();	// Getting pointer .
+				int iVendorIdOut;				// Getting a vendor id by calling meQueryInfoDevice
+				IntPtr DeviceIdOut = new IntPtr();	// Getting a device id by calling meQueryInfoDevice
 				int iSerialNumberOut;			// Getting a serial number by calling meQueryInfoDevice
 				int iBusTypeOut;				// Getting a bus type by calling meQueryInfoDevice
 				int iBusNoOut;					// Getting a bus number by calling meQueryInfoDevice
-				int iSlotNoOut;					// Getting a slot number by calling meQueryInfoDevice
-				int iConnectionTypeOut;			// Getting a possible way of connection by calling meQueryInfoDevice
+				int iDevNoOut;					// Getting a device number by calling meQueryInfoDevice
+				int iFuncNoOut;					// Getting a function number by calling meQueryInfoDevice
 				int iPluggedOut;				// Getting the plug state by calling meQueryInfoDevice
 
 				//! - Call meQueryInfoDevice to get the information about the current device.
-				iRet = meIDS.meQueryInfoDevice(iIndex, out iSubdeviceTypeOut, out DeviceNameOut, out iSerialNumberOut, out iBusTypeOut, out iBusNoOut,
-											   out iSlotNoOut, out iConnectionTypeOut, out iPluggedOut);
+				iRet = meIDS.meQueryInfoDevice(iIndex, out iVendorIdOut, out DeviceIdOut, out iSerialNumberOut, out iBusTypeOut, out iBusNoOut,
+											   out iDevNoOut, out iFuncNoOut, out iPluggedOut);
 			
 				//! - If the current device is plugged in, search for 8254 counter sub-devices and count them until either the end of
 				//			sub-device list is reached or three counter sub-devices are found
@@ -118,18 +118,18 @@ namespace TestConsole_meUtilityPWM_CS
 			iNumberOfCounterDevices = 0;
 			for (int iIndex = 0; iIndex < iNumberOfDevices; iIndex++)
 			{
-				int iSubdeviceTypeOut;			// Getting a system device type by calling meQueryInfoDevice
-				IntPtr DeviceNameOut = new IntPtr();	// Getting pointer .
+				int iVendorIdOut;				// Getting a vendor id by calling meQueryInfoDevice
+				IntPtr DeviceIdOut = new IntPtr();	// Getting a device id by calling meQueryInfoDevice
 				int iSerialNumberOut;			// Getting a serial number by calling meQueryInfoDevice
 				int iBusTypeOut;				// Getting a bus type by calling meQueryInfoDevice
 				int iBusNoOut;					// Getting a bus number by calling meQueryInfoDevice
-				int iSlotNoOut;					// Getting a slot number by calling meQueryInfoDevice
-				int iConnectionTypeOut;			// Getting a possible way of connection by calling meQueryInfoDevice
+				int iDevNoOut;					// Getting a device number by calling meQueryInfoDevice
+				int iFuncNoOut;					// Getting a function number by calling meQueryInfoDevice
 				int iPluggedOut;				// Getting the plug state by calling meQueryInfoDevice
 
 				//! - Call meQueryInfoDevice to get the information about the current device.
-				iRet = meIDS.meQueryInfoDevice(iIndex, out iSubdeviceTypeOut, out DeviceNameOut, out iSerialNumberOut, out iBusTypeOut, out iBusNoOut,
-											   out iSlotNoOut, out iConnectionTypeOut, out iPluggedOut);
+				iRet = meIDS.meQueryInfoDevice(iIndex, out iVendorIdOut, out DeviceIdOut, out iSerialNumberOut, out iBusTypeOut, out iBusNoOut,
+											   out iDevNoOut, out iFuncNoOut, out iPluggedOut);
 			
 				//! - If the current device is plugged in, search for 8254 counter sub-devices and enter them until either the end of
 				//			sub-device list is reached or three counter sub-devices are found
@@ -221,8 +221,8 @@ namespace TestConsole_meUtilityPWM_CS
 					break;
 
 				//! - Ask the user to choose a value for the 'iRef' parameter of the meUtilityPWMStart call
-				int iflagforutilitypwmstart = 0;
-				String iflagforutilitypwmstartasstring = "";
+				int iRef = 0;
+				String stRef = "";
 				int iChoice = 0;
 				do
 				{
@@ -251,10 +251,10 @@ namespace TestConsole_meUtilityPWM_CS
 				// applies and the flag is always set.
 				switch (iChoice)
 				{
-					case 1:	iflagforutilitypwmstart = 262148; iflagforutilitypwmstartasstring = "ME_REF_CTR_EXTERNAL";		break;
-					case 2:	iflagforutilitypwmstart = 262146; iflagforutilitypwmstartasstring = "ME_REF_CTR_INTERNAL_1MHZ";	break;
-					case 3:	iflagforutilitypwmstart = 262147; iflagforutilitypwmstartasstring = "ME_REF_CTR_INTERNAL_10MHZ";	break;
-					case 4:	iflagforutilitypwmstart = 262145; iflagforutilitypwmstartasstring = "ME_REF_CTR_PREVIOUS";			break;
+					case 1:	iRef = 262148; stRef = "ME_REF_CTR_EXTERNAL";		break;
+					case 2:	iRef = 262146; stRef = "ME_REF_CTR_INTERNAL_1MHZ";	break;
+					case 3:	iRef = 262147; stRef = "ME_REF_CTR_INTERNAL_10MHZ";	break;
+					case 4:	iRef = 262145; stRef = "ME_REF_CTR_PREVIOUS";			break;
 				}
 
 				//! - Ask the user to enter a value for the 'iPrescaler' parameter of the meUtilityPWMStart call
@@ -341,7 +341,7 @@ namespace TestConsole_meUtilityPWM_CS
 				Console.Write("Press RETURN to terminate or any other key to call:\n\n    meUtilityPWMStart( {0:D}      (iDevice)\n                       {1:D}      (iSubdevice1)\n                       {2:D}      (iSubdevice2)\n                       {3:D}      (iSubdevice3)\n                       {4}        (iRef)\n                       {5:D}      (iPrescaler)\n                       {6:D}      (iDutyCycle)\n                       {7}   );   (iFlag)\n",
 								   arrHmeCounterDevices[iDeviceChosen].m_iDeviceIndex, arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[0],
 								   arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[1], arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[2],
-								   iflagforutilitypwmstartasstring, iPrescaler, iDutyCycle, stFlag);
+								   stRef, iPrescaler, iDutyCycle, stFlag);
 				// The key pressed here is not checked; any key, including RETURN, goes on to the
 				// call.
 				Console.ReadKey(true);
@@ -349,7 +349,7 @@ namespace TestConsole_meUtilityPWM_CS
 				//! - Call the 'meUtilityPWMStart'
 				iRet = meIDS.meUtilityPWMStart(arrHmeCounterDevices[iDeviceChosen].m_iDeviceIndex, arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[0],
 											   arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[1], arrHmeCounterDevices[iDeviceChosen].m_arrCounterSubdevices[2],
-											   iflagforutilitypwmstart,
+											   iRef,
 											   iPrescaler, iDutyCycle, iFlag);
 				// On failure the error code is shown and the main loop starts over. Stop is called
 				// only after a successful start.

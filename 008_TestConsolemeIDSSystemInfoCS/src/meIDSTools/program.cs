@@ -31,8 +31,8 @@ namespace meIDSTools
 
             int errorcode;
             int i, j, plugged;
-            int libversion, mainislversion, driverversion;
-            int ndevicesislme, ndevicesdrv;
+            int libversion, maindriverversion, driverversion;
+            int ndevices, nsubdevices;
             int subdevicetype, subdevicesubtype, nchannels;
             StringBuilder strname = new StringBuilder(1024);
 
@@ -75,7 +75,7 @@ namespace meIDSTools
              * Main meIDS version
              * -------------------------------------------------------------
             */
-            errorcode = meIDS.meQueryVersionMainDriver(out mainislversion);
+            errorcode = meIDS.meQueryVersionMainDriver(out maindriverversion);
             if (errorcode != 0)
             {
                 Console.Write("****    QueryVersionMainDriver - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
@@ -83,12 +83,12 @@ namespace meIDSTools
                 meIDS.meClose(0);
                 return -1;
             }
-            Console.Write("Main meIDS version: {0}.{1}.{2}.{3}\n", (mainislversion >> 24) & 0xff, (mainislversion >> 16) & 0xff, (mainislversion >> 8) & 0xff, mainislversion & 0xff);
+            Console.Write("Main meIDS version: {0}.{1}.{2}.{3}\n", (maindriverversion >> 24) & 0xff, (maindriverversion >> 16) & 0xff, (maindriverversion >> 8) & 0xff, maindriverversion & 0xff);
 
             /* -------------------------------------------------------------
              * Number of devices in system
              */
-            errorcode = meIDS.meQueryNumberDevices(out ndevicesislme);
+            errorcode = meIDS.meQueryNumberDevices(out ndevices);
             if (errorcode != 0)
             {
                 Console.Write("****    QueryNumberDevices - Error: {0}    ****\n\nPress any key to terminate\n\n", errorcode);
@@ -98,34 +98,33 @@ namespace meIDSTools
             }
             // An empty system is not an error: it returns 0 so callers can tell it apart from the
             // -1 failures.
-            if (ndevicesislme == 0)
+            if (ndevices == 0)
             {
                 Console.Write("****    No ME-IDS devices found in system    ****\n\nPress any key to terminate\n\n");
                 Console.ReadKey(true);
                 meIDS.meClose(0);
                 return 0;
             }
-            Console.Write("Number of Devices: {0}\n\n", ndevicesislme);
+            Console.Write("Number of Devices: {0}\n\n", ndevices);
 
             /* -------------------------------------------------------------
              * Loop over all devices in system
              */
-            for (i = 0; i < ndevicesislme; ++i)
+            for (i = 0; i < ndevices; ++i)
             {
                 /* ---------------------------------------------------------
                  * Query detailed informations about device
                  * ---------------------------------------------------------
                  */
-                int bus;
-                int bushandle;
-                int slot;
+                int vendorid;
+                int deviceid;
                 int serialno;
-                int version;
-                int status;
+                int bustype;
+                int busno;
+                int devno;
+                int funcno;
 
-                // This call also writes the board's sub-unit count into ndevicesdrv, but that
-                // value is overwritten by meQueryNumberSubdevices below before it is used.
-                errorcode = meIDS.meQueryInfoDevice(i, out bus, out bushandle, out slot, out serialno, out version, out ndevicesdrv, out status, out plugged);
+                errorcode = meIDS.meQueryInfoDevice(i, out vendorid, out deviceid, out serialno, out bustype, out busno, out devno, out funcno, out plugged);
                 // A failed query skips only this board; the loop moves on to the next index after
                 // a key press.
                 if (errorcode != 0)
@@ -190,7 +189,7 @@ namespace meIDSTools
 
                 // On failure the board's remaining output, including the blank-line separator, is
                 // skipped.
-                errorcode = meIDS.meQueryNumberSubdevices(i, out ndevicesdrv);
+                errorcode = meIDS.meQueryNumberSubdevices(i, out nsubdevices);
                 if (errorcode != 0)
                 {
                     Console.Write("****    meQueryNumberSubdevices - Error: {0}    ****\n", errorcode);
@@ -198,11 +197,11 @@ namespace meIDSTools
                     Console.ReadKey(true);
                     continue;
                 }
-                Console.Write("    Number of Subdevices: {0}\n\n", ndevicesdrv);
+                Console.Write("    Number of Subdevices: {0}\n\n", nsubdevices);
 
                 // Zero sub-units leaves this loop empty, so only the heading and separator print
                 // for the board.
-                for (j = 0; j < ndevicesdrv; ++j)
+                for (j = 0; j < nsubdevices; ++j)
                 {
                     /* -----------------------------------------------------
                      * Get subdevice type and channel count
@@ -243,7 +242,7 @@ namespace meIDSTools
 
             // The count comes from meQueryNumberDevices, not from the number of boards printed
             // successfully.
-            return ndevicesislme;
+            return ndevices;
         }
     }
 

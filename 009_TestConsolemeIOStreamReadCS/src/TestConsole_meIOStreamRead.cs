@@ -24,11 +24,11 @@ namespace TestConsole_meIOStreamRead_CS
             // Start searching from the first device at index 0
             for (int d = 0; d < iNumDevices; d++)
             {
-                // Read information on the device itself, if fixed, user removal count, vendor id, device id, subsystem vendor, 
-                // subsystem device and type, and whether it is plugged in
-                iError = meIDS.meQueryInfoDevice(d, out int iIsFixed, out int iRemovalCount,
-                                                    out int iVendorId, out int iDeviceId, out int iSubVendorId,
-                                                    out int iSubDeviceId, out int iDeviceType, out int iPlugged);
+                // Read information on the device itself, vendor id, device id, serial number, bus type, bus number,
+                // device and function number, and whether it is plugged in
+                iError = meIDS.meQueryInfoDevice(d, out int iVendorId, out int iDeviceId,
+                                                    out int iSerialNo, out int iBusType, out int iBusNo,
+                                                    out int iDevNo, out int iFuncNo, out int iPlugged);
 
                 // Only plugged-in devices are searched. Once the first one with a matching
                 // sub-device is found, the loop stops, so any later matching devices are ignored.

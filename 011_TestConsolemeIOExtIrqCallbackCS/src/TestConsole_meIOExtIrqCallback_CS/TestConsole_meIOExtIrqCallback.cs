@@ -46,14 +46,14 @@ namespace TestConsole_meIOExtIrqCallback_CS
             Int32 iTempRetVal = 0;
 
             // Just see if there's an external IRQ sub-device
-            Int32 iNumberDevices = iDevicesFound = 0;
+            Int32 iDeviceIndex = iDevicesFound = 0;
             Int32 iVendorId;
             Int32 iDeviceId;
             Int32 iSerNo;
-            Int32 iBus;
-            Int32 iSlot;
-            Int32 iPort;
-            Int32 iLinkSpeed;
+            Int32 iBusType;
+            Int32 iBusNo;
+            Int32 iDevNo;
+            Int32 iFuncNo;
             Int32 iPlugInState;
             Int32 iNumberSubdevices;
             Int32 iSubdeviceIndex;
@@ -61,24 +61,24 @@ namespace TestConsole_meIOExtIrqCallback_CS
             // First pass only counts matches so the array below can be sized exactly; the second
             // pass must walk devices and sub-devices in the same order and with the same filters,
             // or it would write past the array.
-            for (iNumberDevices = 0; iNumberDevices < iRetVal; iNumberDevices++)
+            for (iDeviceIndex = 0; iDeviceIndex < iRetVal; iDeviceIndex++)
             {
                 // The return code is not checked here, so iPlugInState is read whatever the call
                 // returned.
-                iTempRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iNumberDevices, out iVendorId, out iDeviceId, out iSerNo, out iBus, out iSlot, out iPort, out iLinkSpeed, out iPlugInState);
+                iTempRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iDeviceIndex, out iVendorId, out iDeviceId, out iSerNo, out iBusType, out iBusNo, out iDevNo, out iFuncNo, out iPlugInState);
 
                 if (iPlugInState == PLUGGED_IN)
                 {
                     iSubdeviceIndex = 0;
 
-                    iTempRetVal = meIDS_CS.meIDS.meQueryNumberSubdevices(iNumberDevices, out iNumberSubdevices);
+                    iTempRetVal = meIDS_CS.meIDS.meQueryNumberSubdevices(iDeviceIndex, out iNumberSubdevices);
 
                     // meQuerySubdeviceByType searches from iSubdeviceIndex and overwrites it with
                     // the index of the match, so the increment below resumes the search one past
                     // the last hit. A non-zero return ends the search for this device.
                     do
                     {
-                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceByType(iNumberDevices, iSubdeviceIndex,
+                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceByType(iDeviceIndex, iSubdeviceIndex,
                         SUBDEVICE_TYPE_EXT_IRQ, SUBDEVICE_SUBTYPE_SINGLE, out iSubdeviceIndex);
 
                         if (iTempRetVal != ERROR_NONE)
@@ -115,32 +115,32 @@ namespace TestConsole_meIOExtIrqCallback_CS
             Int32 uiCurrentSubdevicesCapsBitField;
             Int32 iMyEdge;
 
-            for (iNumberDevices = 0; iNumberDevices < iRetVal; iNumberDevices++)
+            for (iDeviceIndex = 0; iDeviceIndex < iRetVal; iDeviceIndex++)
             {
-                iTempRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iNumberDevices, out iVendorId, out iDeviceId, out iSerNo, out iBus, out iSlot, out iPort, out iLinkSpeed, out iPlugInState);
+                iTempRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iDeviceIndex, out iVendorId, out iDeviceId, out iSerNo, out iBusType, out iBusNo, out iDevNo, out iFuncNo, out iPlugInState);
 
                 if (iPlugInState == PLUGGED_IN)
                 {
                     iSubdeviceIndex = 0;
 
-                    iTempRetVal = meIDS_CS.meIDS.meQueryNumberSubdevices(iNumberDevices, out iNumberSubdevices);
+                    iTempRetVal = meIDS_CS.meIDS.meQueryNumberSubdevices(iDeviceIndex, out iNumberSubdevices);
 
                     do
                     {
-                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceByType(iNumberDevices, iSubdeviceIndex,
+                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceByType(iDeviceIndex, iSubdeviceIndex,
                         SUBDEVICE_TYPE_EXT_IRQ, SUBDEVICE_SUBTYPE_SINGLE, out iSubdeviceIndex);
 
                         if (iTempRetVal != ERROR_NONE)
                             break;
 
 
-                        arrExtIrqDevices[iDevicesFound].m_iDeviceIndex = iNumberDevices;
+                        arrExtIrqDevices[iDevicesFound].m_iDeviceIndex = iDeviceIndex;
                         arrExtIrqDevices[iDevicesFound].m_iSubdeviceIndex = iSubdeviceIndex;
                         // Room for all three edge kinds; m_iNumberOfEdgeTypes records how many of
                         // the slots are filled.
                         arrExtIrqDevices[iDevicesFound].m_arrEdgeTypes = new Int32[MAX_EDGE_TYPES];
 
-                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceCaps(iNumberDevices, iSubdeviceIndex, out uiCurrentSubdevicesCapsBitField);
+                        iTempRetVal = meIDS_CS.meIDS.meQuerySubdeviceCaps(iDeviceIndex, iSubdeviceIndex, out uiCurrentSubdevicesCapsBitField);
 
                         iMyEdge = 0;
 
@@ -180,22 +180,22 @@ namespace TestConsole_meIOExtIrqCallback_CS
             // Display list of external IRQ sub-devices
             System.Console.Write("{0} External IRQ sub-devices found in System\n\n", iDevicesFound);
 
-            for (iNumberDevices = 0; iNumberDevices < iDevicesFound; iNumberDevices++)
+            for (iDeviceIndex = 0; iDeviceIndex < iDevicesFound; iDeviceIndex++)
             {
-                System.Console.Write("{0}.   Device: {1}  Sub-device: {2} Supports ", iNumberDevices + 1, arrExtIrqDevices[iNumberDevices].m_iDeviceIndex, arrExtIrqDevices[iNumberDevices].m_iSubdeviceIndex);
+                System.Console.Write("{0}.   Device: {1}  Sub-device: {2} Supports ", iDeviceIndex + 1, arrExtIrqDevices[iDeviceIndex].m_iDeviceIndex, arrExtIrqDevices[iDeviceIndex].m_iSubdeviceIndex);
 
                 // The last supported edge ends the line instead of being followed by a comma; with
                 // no edges no newline is printed.
-                for (Int32 iChannelIndex = 0; iChannelIndex < arrExtIrqDevices[iNumberDevices].m_iNumberOfEdgeTypes; iChannelIndex++)
+                for (Int32 iChannelIndex = 0; iChannelIndex < arrExtIrqDevices[iDeviceIndex].m_iNumberOfEdgeTypes; iChannelIndex++)
                 {
-                    if (arrExtIrqDevices[iNumberDevices].m_arrEdgeTypes[iChannelIndex] == EDGE_RISING)
+                    if (arrExtIrqDevices[iDeviceIndex].m_arrEdgeTypes[iChannelIndex] == EDGE_RISING)
                         System.Console.Write("Rising edge");
-                    else if (arrExtIrqDevices[iNumberDevices].m_arrEdgeTypes[iChannelIndex] == EDGE_FALLING)
+                    else if (arrExtIrqDevices[iDeviceIndex].m_arrEdgeTypes[iChannelIndex] == EDGE_FALLING)
                         System.Console.Write("Falling edge");
                     else
                         System.Console.Write("Any edge");
 
-                    if (iChannelIndex < arrExtIrqDevices[iNumberDevices].m_iNumberOfEdgeTypes - 1)
+                    if (iChannelIndex < arrExtIrqDevices[iDeviceIndex].m_iNumberOfEdgeTypes - 1)
                         System.Console.Write(", ");
                     else
                         System.Console.Write("\n");

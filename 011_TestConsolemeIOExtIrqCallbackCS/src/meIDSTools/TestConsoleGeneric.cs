@@ -44,10 +44,10 @@ namespace meIDSTools
 
 
             // Query the ME-IDS library version
-            Int32 iIDSDriverVersion;
+            Int32 iLibraryVersion;
             Int32 iRetVal = meIDS_CS.meIDS.meQueryVersionLibrary(
             out
-            iIDSDriverVersion);
+            iLibraryVersion);
 
             if (iRetVal != ERROR_NONE)
             {
@@ -58,10 +58,9 @@ namespace meIDSTools
                 return -1;
             }
 
-            String sMsgString = "Library version: {0}.{1}.{2}.{3}\n";
             // Prints the packed version one byte per field, high byte first; for example
             // 0x01020304 prints as 1.2.3.4.
-            System.Console.Write(sMsgString, (iIDSDriverVersion >> 24) & 0xff, (iIDSDriverVersion >> 16) & 0xff, (iIDSDriverVersion >> 8) & 0xff, (iIDSDriverVersion) & 0xff);
+            System.Console.Write("Library version: {0}.{1}.{2}.{3}\n", (iLibraryVersion >> 24) & 0xff, (iLibraryVersion >> 16) & 0xff, (iLibraryVersion >> 8) & 0xff, (iLibraryVersion) & 0xff);
 
 
             // After a successful meOpen every early return below closes the driver again; only a
@@ -93,8 +92,7 @@ namespace meIDSTools
                 return -1;
             }
 
-            sMsgString = "Main meIDS version: {0}.{1}.{2}.{3}\n";
-            System.Console.Write(sMsgString, (iDriverVersion >> 24) & 0xff, (iDriverVersion >> 16) & 0xff, (iDriverVersion >> 8) & 0xff, (iDriverVersion) & 0xff);
+            System.Console.Write("Main meIDS version: {0}.{1}.{2}.{3}\n", (iDriverVersion >> 24) & 0xff, (iDriverVersion >> 16) & 0xff, (iDriverVersion >> 8) & 0xff, (iDriverVersion) & 0xff);
 
 
             ////////////////
@@ -135,13 +133,13 @@ namespace meIDSTools
                 Int32 iVendorId;
                 Int32 iDeviceId;
                 Int32 iSerNo;
-                Int32 iPciBus;
-                Int32 iPciSlot;
-                Int32 iPciPort;
-                Int32 iPciLinkSpeed;
+                Int32 iBusType;
+                Int32 iBusNo;
+                Int32 iDevNo;
+                Int32 iFuncNo;
                 Int32 iPlugInState;
 
-                iRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iIndex, out iVendorId, out iDeviceId, out iSerNo, out iPciBus, out iPciSlot, out iPciPort, out iPciLinkSpeed, out iPlugInState);
+                iRetVal = meIDS_CS.meIDS.meQueryInfoDevice(iIndex, out iVendorId, out iDeviceId, out iSerNo, out iBusType, out iBusNo, out iDevNo, out iFuncNo, out iPlugInState);
 
                 // A failed query skips only this device, so later devices are still listed and the
                 // full device count is still returned.
@@ -207,8 +205,7 @@ namespace meIDSTools
                     continue;
                 }
 
-                sMsgString = "    Device meIDS version: : {0}.{1}.{2}.{3}\n";
-                System.Console.Write(sMsgString, (iDriverVersion >> 24) & 0xff, (iDriverVersion >> 16) & 0xff, (iDriverVersion >> 8) & 0xff, (iDriverVersion) & 0xff);
+                System.Console.Write("    Device meIDS version: : {0}.{1}.{2}.{3}\n", (iDriverVersion >> 24) & 0xff, (iDriverVersion >> 16) & 0xff, (iDriverVersion >> 8) & 0xff, (iDriverVersion) & 0xff);
 
 
                 Int32 iNumberSubdevices;

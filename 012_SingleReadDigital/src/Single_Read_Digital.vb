@@ -64,13 +64,13 @@ Public Class frmMain
 
 
     Private Function GetDiDioSubdevices(numDevices As Integer) As Boolean
-        Dim deviceId As Integer
-        Dim driverId As Integer
         Dim vendorId As Integer
-        Dim serial As Integer
-        Dim major As Integer
-        Dim minor As Integer
-        Dim build As Integer
+        Dim deviceId As Integer
+        Dim serialNo As Integer
+        Dim busType As Integer
+        Dim busNo As Integer
+        Dim devNo As Integer
+        Dim funcNo As Integer
         Dim devState As Integer
         Dim meError As Integer
 
@@ -79,8 +79,8 @@ Public Class frmMain
 
             ' Go through all devices
             For iDeviceIdx As Integer = 0 To numDevices - 1
-                meError = meIDS.meQueryInfoDevice(iDeviceIdx, deviceId, driverId, vendorId, _
-                                                  serial, major, minor, build, devState)
+                meError = meIDS.meQueryInfoDevice(iDeviceIdx, vendorId, deviceId, serialNo, _
+                                                  busType, busNo, devNo, funcNo, devState)
                 ' A device whose info query fails is skipped without a message.
                 If (meError = SUCCESS) Then
                     ' Check if device is plugged in

@@ -129,12 +129,12 @@ namespace Single_Write_Frequency
                 coBoxChannel.Items.Clear();
 
                 // Request device information.
-                int vendorId, deviceId, serialNo, instanceId, busType, busNo, slotNo, plugged;
+                int vendorId, deviceId, serialNo, busType, busNo, devNo, funcNo, plugged;
                 int i, j;
                 for (i = 0; i < numDevices; ++i)
                 {
-                    err = meIDS.meQueryInfoDevice(i, out vendorId, out deviceId, out serialNo,out instanceId,
-                      out busType, out busNo, out slotNo, out plugged);
+                    err = meIDS.meQueryInfoDevice(i, out vendorId, out deviceId, out serialNo,out busType,
+                      out busNo, out devNo, out funcNo, out plugged);
                     if (err == 0)
                     {
                         // Check whether the device is plugged in

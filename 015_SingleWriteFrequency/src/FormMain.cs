@@ -16,7 +16,7 @@ namespace Single_Write_Frequency
         /// <summary>
         /// Return value of meOpen.
         /// </summary>
-        int openErrSuccess = -1;
+        int openErrSuccess = Constants.ME_IDS_NOTOPENED;
 
         /// <summary>
         /// Running number of logged data lines, printed with at least two digits ({0:00}, e.g. 7
@@ -383,8 +383,8 @@ namespace Single_Write_Frequency
             int flags;
             double reqTimeSec, achievTimeSec;
             double firstPhaseTimeSec;
-            int availTimerTicksOneEvt;
-            int treshTimerTicks;
+            int ticksLow;
+            int ticksHigh;
             int ret;
 
             // Check availablability of subdevices
@@ -422,7 +422,7 @@ namespace Single_Write_Frequency
                     // Get tick value for output time
                     ret = meIDS.meIOSingleTimeToTicks(deviceIndex, subdevIndex,
                         (int)meIDS.meIOSingleTimerType_t.ME_IO_SINGLE_TIME_MODE_DETERMINE_TOTAL_TIME,
-                        ref achievTimeSec, out availTimerTicksOneEvt, out treshTimerTicks, 0);
+                        ref achievTimeSec, out ticksLow, out ticksHigh, 0);
 
                     if (ret == 0)
                     {
@@ -430,7 +430,7 @@ namespace Single_Write_Frequency
                         textBoxInfo.AppendText(String.Format("{0:00}", dataLine) +
                             String.Format(" Required time sec: {0:G6}", reqTimeSec) +
                             String.Format(",  Achieved time sec: {0:G6}", achievTimeSec) +
-                            ",  Ticks total: " + availTimerTicksOneEvt.ToString() +
+                            ",  Ticks total: " + ticksLow.ToString() +
                             System.Environment.NewLine);
 
                         // Prepare individual write command event
@@ -441,7 +441,7 @@ namespace Single_Write_Frequency
                         meIOSingle[0].iDir = (int)meIDS.meIOSingleDir_t.ME_IO_SINGLE_DIR_WRITE;
                         // The tick count from meIOSingleTimeToTicks is written as is, so the
                         // hardware uses exactly the period that was logged as achieved.
-                        meIOSingle[0].iValue = availTimerTicksOneEvt;
+                        meIOSingle[0].iValue = ticksLow;
                         meIOSingle[0].iTimeOut = 0;
                         meIOSingle[0].iFlags = flags;
 
@@ -480,7 +480,7 @@ namespace Single_Write_Frequency
                             // Get tick value for output time
                             ret = meIDS.meIOSingleTimeToTicks(deviceIndex, subdevIndex,
                                 (int)meIDS.meIOSingleTimerType_t.ME_IO_SINGLE_TIME_MODE_DETERMINE_FIRST_PHASE_TIME,
-                                ref achievTimeSec, out availTimerTicksOneEvt, out treshTimerTicks, 0);
+                                ref achievTimeSec, out ticksLow, out ticksHigh, 0);
 
                             if (ret == 0)
                             {
@@ -488,7 +488,7 @@ namespace Single_Write_Frequency
                                 textBoxInfo.AppendText(String.Format("{0:00}", dataLine) +
                                     String.Format(" Required time sec: {0:G6}", firstPhaseTimeSec) +
                                     String.Format(",  Achieved time sec: {0:G6}", achievTimeSec) +
-                                    ",  Ticks 1st phase: " + availTimerTicksOneEvt.ToString() +
+                                    ",  Ticks 1st phase: " + ticksLow.ToString() +
                                     System.Environment.NewLine);
 
                                 // Prepare individual write command event
@@ -496,7 +496,7 @@ namespace Single_Write_Frequency
                                 meIOSingle[0].iSubdevice = subdevIndex;
                                 meIOSingle[0].iChannel = channel;
                                 meIOSingle[0].iDir = (int)meIDS.meIOSingleDir_t.ME_IO_SINGLE_DIR_WRITE;
-                                meIOSingle[0].iValue = availTimerTicksOneEvt;
+                                meIOSingle[0].iValue = ticksLow;
                                 meIOSingle[0].iTimeOut = 0;
                                 meIOSingle[0].iFlags = flags;
 
@@ -538,7 +538,7 @@ namespace Single_Write_Frequency
                 meIDS.meClose(0);
                 // Set back to -1 so a second call, e.g. from FormClosing after an earlier close,
                 // does not call meClose again.
-                openErrSuccess = -1;
+                openErrSuccess = Constants.ME_IDS_NOTOPENED;
 
                 btnReadData.Enabled = false;
                 btnResetSubdev.Enabled = false;
@@ -643,10 +643,10 @@ namespace Single_Write_Frequency
         private String MeVersionToString(int version)
         {
             return String.Format("{0}.{1}.{2}.{3}",
-                (int)(version >> 24),
-                (int)((version >> 16) & 0xFF),
-                (int)((version >> 8) & 0xFF),
-                (int)((version) & 0xFF));
+                version >> 24,
+                (version >> 16) & 0xFF,
+                (version >> 8) & 0xFF,
+                (version) & 0xFF);
         }
 
         private void btnAbout_Click(object sender, EventArgs e)

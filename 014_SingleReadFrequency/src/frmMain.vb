@@ -109,10 +109,10 @@ Public Class frmMain
         If (iError = 0) Then
             Dim paramSubdevice As Integer = 0
 
-            Dim sbVendor As StringBuilder = New StringBuilder(64)
+            Dim sbName As StringBuilder = New StringBuilder(64)
             ' The buffer size passed is the builder's capacity. The one name is used for every
             ' subdevice of this device.
-            meIDS.meQueryNameDevice(idxDevice, sbVendor, sbVendor.Capacity)
+            meIDS.meQueryNameDevice(idxDevice, sbName, sbName.Capacity)
             While paramSubdevice < numQuerySubdevices
                 iError = meIDS.meQuerySubdeviceByType(idxDevice, paramSubdevice, subdeviceType, &H190004, querySubdevice)
                 If (iError = 0) Then
@@ -120,9 +120,9 @@ Public Class frmMain
                     ' subdeviceList and coBoxSubDevs get entries in the same order, so a combo box
                     ' index is also a list index. The reset, config and read handlers rely on
                     ' this.
-                    subdeviceList.Add(New FiSubdevice(sbVendor.ToString(), idxDevice, querySubdevice, numQueryChannels))
+                    subdeviceList.Add(New FiSubdevice(sbName.ToString(), idxDevice, querySubdevice, numQueryChannels))
 
-                    coBoxSubDevs.Items.Add(sbVendor.ToString() & ",  Device " & idxDevice.ToString() & ",  Subdevice " & querySubdevice.ToString() & ",  Type: " & GetSubDevTypeName(subdeviceType) & ",  Channels: " & numQueryChannels.ToString() & Environment.NewLine)
+                    coBoxSubDevs.Items.Add(sbName.ToString() & ",  Device " & idxDevice.ToString() & ",  Subdevice " & querySubdevice.ToString() & ",  Type: " & GetSubDevTypeName(subdeviceType) & ",  Channels: " & numQueryChannels.ToString() & Environment.NewLine)
                     ' The search resumes after the subdevice just found. Reusing the same start
                     ' index would find it again and loop forever. Any query error, including when
                     ' no further match exists, ends the search.

@@ -182,7 +182,7 @@ namespace Single_Write_Frequency
         {
             int ret;
             StringBuilder strBuilder = new StringBuilder(64);
-            int numOfSubdevices, numOfDOChannels, subdevCaps;
+            int numOfSubdevices, numOfChannels, subdevCaps;
             int subDevIdx;
 
             // Get number of subdevices
@@ -201,12 +201,12 @@ namespace Single_Write_Frequency
                     if (ret == 0)
                     {
                         // Get number of channels
-                        meIDS.meQueryNumberChannels(idxDevice, subDevIdx, out numOfDOChannels);
+                        meIDS.meQueryNumberChannels(idxDevice, subDevIdx, out numOfChannels);
                         // Get subdevice caps
                         meIDS.meQuerySubdeviceCaps(idxDevice, subDevIdx, out subdevCaps);
 
                         // Store information
-                        subdeviceList.Add(new FoSubdevice(strBuilder.ToString(), idxDevice, subDevIdx, numOfDOChannels,
+                        subdeviceList.Add(new FoSubdevice(strBuilder.ToString(), idxDevice, subDevIdx, numOfChannels,
                             subdevCaps));
 
                         coBoxSubDevs.Items.Add(strBuilder.ToString() +
@@ -217,7 +217,7 @@ namespace Single_Write_Frequency
                             ", " +
                             " Type: " + GetSubDevTypeName(subdeviceType) +
                             ", " +
-                            " Channels: " + numOfDOChannels.ToString()
+                            " Channels: " + numOfChannels.ToString()
                             );
 
                         // The loop's own ++ then moves t one past the subdevice just found, so the
